@@ -1,0 +1,73 @@
+Imports System.ComponentModel
+Imports System.IO
+Imports System.Net.Sockets
+Imports System.Text
+
+''' <summary>
+''' Relays text from the local client to every remote client in RemoteClientList.
+''' </summary>
+Public Class BackgroundWorkerSendMessageClass
+
+    Public Sub SendMessage(ByVal worker As BackgroundWorker, ByVal e As DoWorkEventArgs)
+
+        'Declare variables
+        Dim ProcessData() As Byte
+        Dim ProcessMessage As String
+        Dim ProcessBytesRead As Integer
+
+' Loops forever, with a fresh buffer on each pass.
+SendMessageLoop:
+
+        Try
+
+            'initialize variables
+            ProcessData = New [Byte](10024) {}
+            ProcessMessage = ""
+
+            'get message to send
+            Dim stream As NetworkStream = LocalClientSocket.GetStream()
+            ProcessBytesRead = stream.Read(ProcessData, 0, Math.Min(LocalClientSocket.ReceiveBufferSize, ProcessData.Length))
+
+            ProcessMessage = System.Text.Encoding.ASCII.GetString(ProcessData, 0, ProcessBytesRead)
+            ' Only whole lines are forwarded. For example, "A" & vbCrLf & "B" becomes "A", and the
+            ' trailing "B" is dropped. A read with no CrLf, including an empty read, makes
+            ' Substring throw, so that pass sends nothing.
+            ProcessMessage = ProcessMessage.Substring(0, ProcessMessage.LastIndexOf("" & vbCrLf))
+
+            ProcessMessage = ProcessMessage + vbCrLf
+
+            ProcessData = System.Text.Encoding.ASCII.GetBytes(ProcessMessage)
+
+            'send message to currect client(s);
+            For i = 0 To UBound(RemoteClientList)
+
+                Try
+                    Dim CurrentStream As NetworkStream = Nothing
+
+                    CurrentStream = RemoteClientList(i).GetStream()
+
+                    CurrentStream.Write(ProcessData, 0, ProcessData.Length)
+
+                    CurrentStream.Flush()
+
+                Catch ex As Exception
+                    ' Failures on disconnected clients are not reported, and those clients remain
+                    ' in the list.
+                    If RemoteClientList(i).Connected Then
+                        ProcessErrorMessage("SendMessage - RemoteClientList", ex.Message)
+                    End If
+                End Try
+
+            Next i
+
+        Catch ex As Exception
+            ProcessErrorMessage("SendMessage", ex.Message)
+        End Try
+
+        'return to read method to avoid premature "end" of backgroundworker when run asynchronously
+        GoTo SendMessageLoop
+
+    End Sub
+
+
+End Class

@@ -1,0 +1,43 @@
+Option Explicit On
+
+''' <summary>
+''' Every reported error in these modules ends here. The program stops, so no caller code runs after
+''' a reported error.
+''' </summary>
+Module ErrorUtilities
+
+
+    '*******************************************************************************************************************
+    '** Procedure handles errors and unhandled exceptions by displaying them, showing relevant parameters, 
+    '**   then ending the program
+    '**  Inputs: The Function Name and the "ex.Message" error message
+    '**  Inputs, Outputs and uses the ErrorParameters() Array
+    '********************************************************************************************************************
+    Public Sub ProcessErrorMessage(ByVal Originator As String, ByVal ErrorMessage As String)
+
+        Dim i As Integer
+        Dim MyString As String
+
+        MyString = ""
+        'Start of ErrorParameters table
+        MyString = "BS Acars Aircraft List v0.15" & " - " & "PROCESSING ERROR" & vbCrLf
+        MyString = MyString & "Error " & ErrorMessage & vbCrLf
+        MyString = MyString & Originator & vbCrLf
+
+        'Print out in rows
+        For i = 1 To UBound(ErrorParameter)
+            ' Slots with an empty name are skipped, and slot 0 is never printed.
+            If ErrorParameter(i).ParamName <> "" Then
+                MyString = MyString & ErrorParameter(i).ParamName & "= " & ErrorParameter(i).ParamValue & vbCrLf
+            End If
+
+        Next
+
+        'Show the dialog box
+        MsgBox(MyString, vbExclamation, "BS Acars Aircraft List v0.15")
+
+        End
+
+    End Sub
+
+End Module
