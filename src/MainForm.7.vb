@@ -37,9 +37,9 @@ Partial Public Class MainForm
             'Have full stop
             If InStr(InLatitude, ".") + 1 = Len(InLatitude) Then
                 'Full stop at end: 1 decimal place
-                OutLatitude = CDbl(Left(InLatitude, 2)) + CDbl(Right(InLatitude, Len(InLatitude) - 2)) / 60
+                OutLatitude = CDbl(Strings.Left(InLatitude, 2)) + CDbl(Strings.Right(InLatitude, Len(InLatitude) - 2)) / 60
 
-                OutLongitude = CDbl(Left(InLongitude, 2)) + CDbl(Right(InLongitude, Len(InLongitude) - 2)) / 60
+                OutLongitude = CDbl(Strings.Left(InLongitude, 2)) + CDbl(Strings.Right(InLongitude, Len(InLongitude) - 2)) / 60
 
                 If CalculateRhumbLineDistance(HomeLatitude, HomeLongitude, OutLatitude, OutLongitude) < 300 Then
                     Return True
@@ -100,8 +100,8 @@ Partial Public Class MainForm
         ' Implied decimal with three places, for example "51508" gives 51.508. Left with a
         ' negative length raises an exception, so strings shorter than three characters (four for
         ' the next layout) make the function throw to its caller.
-        OutLatitude = CDbl(Left(InLatitude, Len(InLatitude) - 3) & "." & Right(InLatitude, 3))
-        OutLongitude = CDbl(Left(InLongitude, Len(InLongitude) - 3) & "." & Right(InLongitude, 3))
+        OutLatitude = CDbl(Strings.Left(InLatitude, Len(InLatitude) - 3) & "." & Strings.Right(InLatitude, 3))
+        OutLongitude = CDbl(Strings.Left(InLongitude, Len(InLongitude) - 3) & "." & Strings.Right(InLongitude, 3))
 
         ' Only the upper bounds are tested. A candidate such as 515.08 fails here and the next
         ' layout is tried.
@@ -117,8 +117,8 @@ Partial Public Class MainForm
 
         ' Four implied latitude places and three longitude places, for example "515083" gives
         ' 51.5083 and "1234" gives 1.234.
-        OutLatitude = CDbl(Left(InLatitude, Len(InLatitude) - 4) & "." & Right(InLatitude, 4))
-        OutLongitude = CDbl(Left(InLongitude, Len(InLongitude) - 3) & "." & Right(InLongitude, 3))
+        OutLatitude = CDbl(Strings.Left(InLatitude, Len(InLatitude) - 4) & "." & Strings.Right(InLatitude, 4))
+        OutLongitude = CDbl(Strings.Left(InLongitude, Len(InLongitude) - 3) & "." & Strings.Right(InLongitude, 3))
 
         If OutLatitude < 90 And OutLongitude < 180 Then
             'Both numbers within range
@@ -133,8 +133,8 @@ Partial Public Class MainForm
         ' Two implied places, for example "5151" gives 51.51. If this last layout also fails, the
         ' function returns the Boolean default False, and the outputs keep this last candidate, so
         ' callers must use them only when True is returned.
-        OutLatitude = CDbl(Left(InLatitude, Len(InLatitude) - 2) & "." & Right(InLatitude, 2))
-        OutLongitude = CDbl(Left(InLongitude, Len(InLongitude) - 2) & "." & Right(InLongitude, 2))
+        OutLatitude = CDbl(Strings.Left(InLatitude, Len(InLatitude) - 2) & "." & Strings.Right(InLatitude, 2))
+        OutLongitude = CDbl(Strings.Left(InLongitude, Len(InLongitude) - 2) & "." & Strings.Right(InLongitude, 2))
 
         If OutLatitude < 90 And OutLongitude < 180 Then
             'Both numbers within range
