@@ -353,6 +353,7 @@ Partial Public Class MainForm
         ' When the options screen closes, the parent form is made enabled again and the 'EnableChanged' event is
         ' raised.  Check if it is the options form that has closed, and if so, load the updated options and enable the start button (options screen can only be opened when data processing is stopped)
         If Me.Enabled = True And SelectedForm = "OPTIONS" Then
+            SelectedForm = ""
             StartButton.Enabled = True
             LoadDataGridSettings()
             LoadFilesAndFolderSettings()
@@ -361,6 +362,7 @@ Partial Public Class MainForm
         ' When the VR options screen closes, the parent form is made enabled again and the 'EnableChanged' event is
         ' raised.  Check if it is the VR options form that has closed, and if so, load the updated VR options and enable the start button
         If Me.Enabled = True And SelectedForm = "VROPTIONS" Then
+            SelectedForm = ""
             StartButton.Enabled = True
             LoadVRSettings()
         End If
@@ -400,9 +402,9 @@ Partial Public Class MainForm
 
             ' There is no retry limit. Start does not move on until the connection succeeds, and
             ' each failed attempt is reported.
-            While tcpClient.Connected = False
+            While VRTcpClient.Connected = False
                 Try
-                    tcpClient.Connect("127.0.0.1", VRPortNumber)
+                    VRTcpClient.Connect("127.0.0.1", VRPortNumber)
                 Catch ex
                     ErrorParameter(1).ParamName = "LastMessageLabel.Text"
                     ErrorParameter(1).ParamValue = LastMessageLabel.Text

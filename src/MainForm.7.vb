@@ -449,8 +449,8 @@ Partial Public Class MainForm
 
     Private Sub SendMessageToPort(ByVal InputString As String)
 
-        ' GetStream throws if tcpClient was never connected or has been closed.
-        Dim clientStream As NetworkStream = tcpClient.GetStream()
+        ' GetStream throws if VRTcpClient was never connected or has been closed.
+        Dim clientStream As NetworkStream = VRTcpClient.GetStream()
         ' ASCII turns any non-ASCII character into "?", which is enough for these comma-separated
         ' digits and letters.
         Dim buffer() As Byte = System.Text.Encoding.ASCII.GetBytes(InputString)

@@ -34,7 +34,9 @@ Module MainModule
 
     Public RemoteClientList() As Net.Sockets.TcpClient
 
-    Public Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Long)
+    Public Sub Sleep(ByVal dwMilliseconds As Long)
+        System.Threading.Thread.Sleep(CInt(dwMilliseconds))
+    End Sub
 
     Public LocalClientSocket As Net.Sockets.TcpClient = Nothing
 
