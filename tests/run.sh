@@ -8,4 +8,4 @@ for PROJECT in tests/TortaTra.Tests.vbproj stubs/*/*.vbproj; do
 done
 PACKAGES="$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')"
 HOME="$(mktemp -d)" MONO_IOMAP=all xvfb-run -a mono "$PACKAGES/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" \
-    tests/bin/Debug/net48/TortaTra.Tests.dll "$@"
+    tests/bin/Debug/net48/TortaTra.Tests.dll -noappdomain "$@"
