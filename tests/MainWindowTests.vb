@@ -43,8 +43,7 @@ Public Class MainWindowTests
         Dim Form = OpenMainForm()
         Try
             LoadAsStartDoes(Form)
-            CallPrivate(Form, "ProcessMessage", SampleLine(0))
-            CallPrivate(Form, "ProcessMessage", SampleLine(1))
+            ProcessSampleLines(Form, 0, 1)
             Dim Click = Sub(Index As Integer) CallPrivate(Form, "AircraftDataGrid_CellMouseClick", Form.AircraftDataGrid,
                                                           New DataGridViewCellMouseEventArgs(0, Index, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)))
             Click(0)

@@ -16,12 +16,8 @@ Public Class MessageTests
         Dim Form = OpenMainForm()
         Try
             LoadAsStartDoes(Form)
-            CallPrivate(Form, "ProcessMessage", SampleLine(0))             ' G-EUUA route
-            CallPrivate(Form, "ProcessMessage", SampleLine(2))             ' G-EUUA ETA
-            CallPrivate(Form, "ProcessMessage", SampleLine(6))             ' G-EUUA position
-            CallPrivate(Form, "ProcessMessage", SampleLine(3))             ' EI-DEA free text
-            CallPrivate(Form, "ProcessMessage", SampleLine(4))             ' G-ZZZZ, not in the database
-            CallPrivate(Form, "ProcessMessage", SampleLine(5))             ' no registration: skipped
+            ' G-EUUA route, ETA and position; EI-DEA free text; G-ZZZZ, not in the database; no registration
+            ProcessSampleLines(Form, 0, 2, 6, 3, 4, 5)
             Assert.Equal(3, Form.AircraftDataGrid.RowCount)
 
             Dim Known = Row(Form, "G-EUUA")
@@ -65,14 +61,12 @@ Public Class MessageTests
         Dim Form = OpenMainForm()
         Try
             LoadAsStartDoes(Form)
-            For Each Index In {0, 1, 3}
-                CallPrivate(Form, "ProcessMessage", SampleLine(Index))
-            Next
+            ProcessSampleLines(Form, 0, 1, 3)
             Form.DisplayNonADSBRadioButton.Checked = True
             Assert.False(Row(Form, "G-EUUA").Visible)
             Assert.True(Row(Form, "G-VROS").Visible)
             Assert.Equal("2/3 rows", Form.RowCountLabel.Text)
-            CallPrivate(Form, "ProcessMessage", SampleLine(6))
+            ProcessSampleLines(Form, 6)
             Assert.False(Row(Form, "G-EUUA").Visible)
             Form.DisplayAllRadioButton.Checked = True
             Assert.True(Row(Form, "G-EUUA").Visible)
@@ -91,9 +85,7 @@ Public Class MessageTests
             CallPrivate(Form, "AircraftDataGrid_ColumnHeaderMouseClick", Grid,
                         New DataGridViewCellMouseEventArgs(0, -1, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)))
             Grid.Sort(Grid.Columns("Registration"), System.ComponentModel.ListSortDirection.Ascending)
-            For Each Index In {1, 0, 3}
-                CallPrivate(Form, "ProcessMessage", SampleLine(Index))
-            Next
+            ProcessSampleLines(Form, 1, 0, 3)
             Assert.Equal({"EI-DEA", "G-EUUA", "G-VROS"}, Grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("Registration").Value)))
         Finally
             Form.Dispose()
@@ -105,8 +97,7 @@ Public Class MessageTests
         Dim Form = OpenMainForm()
         Try
             LoadAsStartDoes(Form)
-            CallPrivate(Form, "ProcessMessage", SampleLine(0))
-            CallPrivate(Form, "ProcessMessage", SampleLine(1))
+            ProcessSampleLines(Form, 0, 1)
             Row(Form, "G-EUUA").Cells("DateTime").Value = Now.AddMinutes(-12)
             Row(Form, "G-VROS").Cells("DateTime").Value = Now.AddMinutes(-9)
             CallPrivate(Form, "CheckForDeletionsTimer_Tick", Nothing, EventArgs.Empty)
@@ -145,9 +136,7 @@ Public Class MessageTests
             Reader.BaseStream.ReadTimeout = 5000
 
             SetPrivate(Form, "VRSendPositions", "DISPLAYNONADSB")
-            CallPrivate(Form, "ProcessMessage", SampleLine(6))             ' G-EUUA is ADS-B: not sent
-            CallPrivate(Form, "ProcessMessage", SampleLine(1))
-            CallPrivate(Form, "ProcessMessage", SampleLine(7))
+            ProcessSampleLines(Form, 6, 1, 7)                           ' G-EUUA (line 6) is ADS-B: not sent
             Dim Lines = Enumerable.Range(0, 5).Select(Function(i) Reader.ReadLine()).ToArray()
             Assert.Equal({"AIR,,1,2,4005C1,", "ID,,1,2,4005C1,", "MSG,1,1,2,4005C1,", "MSG,3,1,2,4005C1,", "MSG,3,1,2,4005C1,"},
                          Lines.Select(Function(l) l.Substring(0, l.IndexOf("4005C1,") + 7)))

@@ -86,6 +86,13 @@ Friend Module TestSupport
         Return File.ReadAllLines(Path.Combine(SampleFolder, "messages.csv"))(Index)
     End Function
 
+    ''' <summary>Hands the sample log's lines with these indexes to ProcessMessage, in this order.</summary>
+    Public Sub ProcessSampleLines(Form As Global.TortaTra.MainForm, ParamArray Indexes() As Integer)
+        For Each Index In Indexes
+            CallPrivate(Form, "ProcessMessage", SampleLine(Index))
+        Next
+    End Sub
+
     Public Function CallPrivate(Target As Object, Name As String, ParamArray Args() As Object) As Object
         Return Target.GetType().GetMethod(Name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Target, Args)
     End Function
