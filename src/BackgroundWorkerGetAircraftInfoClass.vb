@@ -43,7 +43,7 @@ Public Class BackgroundWorkerGetAircraftInfoClass
             If Len(OutputAircraftInfo.ModeS) = 0 Then
                 OutputAircraftInfo.ADSBStatus = False
             Else
-                OutputAircraftInfo.ADSBStatus = False
+                GetAircraftMaxLatitude(OutputAircraftInfo.AircraftId, InputDatabaseName, OutputAircraftInfo.ADSBStatus)
             End If
             OutputAircraftInfo.Registration = InputRegistration
 

@@ -288,10 +288,8 @@ Module SQLiteDatabaseUtilities
         ElseIf Len(GACInputCode) = 4 Then
             GACSQL = "SELECT AirportIATA FROM Airports WHERE AirportICAO = "
         Else
-            ' Any other length shows a message, and End then stops the whole application, not just
-            ' this lookup.
-            MsgBox("INVALID CODE")
-            End
+            ' Any other length is no airport code, so the lookup returns the empty output.
+            Exit Sub
         End If
         GACSQL = GACSQL & "@AirportCode"
         '
@@ -666,8 +664,9 @@ Module SQLiteDatabaseUtilities
                     Case Else
                         '
                         '   Close and dispose of database and command to get possibly unlocked
+                        '   (there is no command yet when the Open fails)
                         '
-                        EDSQLCommand.Dispose()
+                        If EDSQLCommand IsNot Nothing Then EDSQLCommand.Dispose()
                         EDSQLConnection.Close()
                         EDSQLConnection.Dispose()
                         ' Slots 1 and 2 of ErrorParameter carry the operation, the caller and the
@@ -684,14 +683,15 @@ Module SQLiteDatabaseUtilities
             '   You must repeat or bail out
             '
             If EDErrorCount > 100 Then
-                ' A reader exists only for "ExecuteReader", so only then is it closed.
-                If EDOperation = "ExecuteReader" Then
+                ' A reader exists only once an "ExecuteReader" has succeeded, and a command only
+                ' after the Open, so each is closed only when it is there.
+                If EDSQLReader IsNot Nothing Then
                     EDSQLReader.Close()
                 End If
                 '
                 '   Close and dispose of database and command to get possibly unlocked
                 '
-                EDSQLCommand.Dispose()
+                If EDSQLCommand IsNot Nothing Then EDSQLCommand.Dispose()
                 EDSQLConnection.Close()
                 EDSQLConnection.Dispose()
                 ErrorParameter(1).ParamName = EDOperation

@@ -138,6 +138,17 @@ Public Class RulesTests
             Assert.True(CBool(CallPrivate(Form, "AircraftADSBStatus", 1, SampleDatabase())))
             Assert.False(CBool(CallPrivate(Form, "AircraftADSBStatus", 2, SampleDatabase())))   ' no last latitude
             Assert.False(CBool(CallPrivate(Form, "AircraftADSBStatus", 3, SampleDatabase())))   ' no flight
+
+            Dim Worker As New System.ComponentModel.BackgroundWorker With {.WorkerReportsProgress = True}
+            Dim Found As Global.TortaTra.BackgroundWorkerGetAircraftInfoClass.ReturnAircraftInfo = Nothing
+            AddHandler Worker.ProgressChanged, Sub(s, e) Found = e.UserState
+            Dim Lookup As New Global.TortaTra.BackgroundWorkerGetAircraftInfoClass With {.InputRegistration = "G-EUUA", .InputDatabaseName = SampleDatabase()}
+            Lookup.GetAircraftData(Worker, Nothing)
+            Assert.True(Found.ADSBStatus)
+
+            Dim AirportCode = "x"
+            Global.TortaTra.GetAirportCode("EGLLX", SampleDatabase(), AirportCode)
+            Assert.Equal("", AirportCode)
         Finally
             Form.Dispose()
         End Try
