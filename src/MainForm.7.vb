@@ -41,6 +41,9 @@ Partial Public Class MainForm
 
                 OutLongitude = CDbl(Strings.Left(InLongitude, 2)) + CDbl(Strings.Right(InLongitude, Len(InLongitude) - 2)) / 60
 
+                If InNorthSouth = "S" Then OutLatitude = OutLatitude * -1
+                If InEastWest = "W" Then OutLongitude = OutLongitude * -1
+
                 If CalculateRhumbLineDistance(HomeLatitude, HomeLongitude, OutLatitude, OutLongitude) < 300 Then
                     Return True
                 Else
@@ -50,8 +53,8 @@ Partial Public Class MainForm
                 'No full stop at end
                 OutLatitude = CDbl(InLatitude)
 
-                ' When the longitude has no point, this branch returns nothing and the later
-                ' layouts are tried, which overwrite the latitude parsed above.
+                ' When the longitude has no point, the position is not converted: the later
+                ' layouts would put a second point into the latitude.
                 If InStr(InLongitude, ".") > 0 Then
                     OutLongitude = CDbl(InLongitude)
 
@@ -63,6 +66,8 @@ Partial Public Class MainForm
                     Else
                         Return False
                     End If
+                Else
+                    Return False
                 End If
 
             End If
@@ -88,6 +93,9 @@ Partial Public Class MainForm
                 OutLongitude = CDbl(Mid(InLongitude, 1, 3)) + _
                                CDbl(Mid(InLongitude, 4, 2)) / 60 + _
                                CDbl(Mid(InLongitude, 6, 2)) / 3600
+
+                If InNorthSouth = "S" Then OutLatitude = OutLatitude * -1
+                If InEastWest = "W" Then OutLongitude = OutLongitude * -1
 
                 If CalculateRhumbLineDistance(HomeLatitude, HomeLongitude, OutLatitude, OutLongitude) < 300 Then
                     Return True

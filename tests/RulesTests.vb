@@ -75,10 +75,11 @@ Public Class RulesTests
                               If Not CBool(CallPrivate(Form, "ConvertPositionTextToDouble", Args)) Then Return Nothing
                               Return {Math.Round(CDbl(Args(4)), 4), Math.Round(CDbl(Args(5)), 4)}
                           End Function
-            Assert.Equal({51.5, 0.5}, Convert("5130.0", "N", "0030.0", "W"))            ' degrees and minutes: no signs
+            Assert.Equal({51.5, -0.5}, Convert("5130.0", "N", "0030.0", "W"))           ' degrees and minutes
             Assert.Equal({51.5, -0.75}, Convert("51.50", "N", "0.75", "W"))             ' decimal degrees
-            Assert.Equal({51.5131, 0.5131}, Convert("0513047", "N", "0003047", "W"))   ' degrees, minutes, seconds: no signs
-            Assert.Null(Convert("0513047", "N", "1003047", "W"))                        ' ... 100 degrees east is past 300 nm
+            Assert.Null(Convert("51.50", "N", "00120", "W"))                           ' ... with a longitude without a point
+            Assert.Equal({51.5131, -0.5131}, Convert("0513047", "N", "0003047", "W"))  ' degrees, minutes, seconds
+            Assert.Null(Convert("0513047", "N", "1003047", "W"))                        ' ... 100 degrees west is past 300 nm
             Assert.Equal({51.3, -0.12}, Convert("51300", "N", "00120", "W"))            ' three implied places
             Assert.Equal({51.5083, -0.123}, Convert("515083", "N", "00123", "W"))       ' four implied places
             Assert.Equal({51.51, -0.12}, Convert("5151", "N", "0012", "W"))             ' two implied places
