@@ -65,11 +65,11 @@ Module CoordinateCalculations
             CRLDInLat2Rads = CRLDConversionFactor * CRLDInLat2
             CRLDInLon2Rads = CRLDConversionFactor * CRLDInLon2
 
-            'Calculate the Change in Longitude (Mod applies to the start longitude)
-            CRLDdLonFmod = CRLDInLon2Rads - CRLDInLon1Rads Mod (2.0# * Math.PI)
+            'Calculate the Change in Longitude, taken into the range 0 - 2*PI (VB Mod keeps the sign, so 2*PI is added first)
+            CRLDdLonFmod = ((CRLDInLon2Rads - CRLDInLon1Rads) Mod (2.0# * Math.PI) + 2.0# * Math.PI) Mod (2.0# * Math.PI)
 
-            'Calculate the reverse Change in Longitude (Mod applies to the end longitude)
-            CRLDdPsiFmod = CRLDInLon1Rads - CRLDInLon2Rads Mod (2.0# * Math.PI)
+            'Calculate the reverse Change in Longitude, in the same range
+            CRLDdPsiFmod = ((CRLDInLon1Rads - CRLDInLon2Rads) Mod (2.0# * Math.PI) + 2.0# * Math.PI) Mod (2.0# * Math.PI)
 
             'Calculate the Change in Latitude (Dphi)
             CRLDDphi = Math.Log(Math.Tan(CRLDInLat2Rads / 2.0# + Math.PI / 4.0#) / Math.Tan(CRLDInLat1Rads / 2.0# + Math.PI / 4.0#))
@@ -192,6 +192,10 @@ Module CoordinateCalculations
             ' Longitude change is east-positive and dPhi north-positive, so Atan2(east, north)
             ' measures clockwise from north. Due east gives Atan2(+, 0) = π/2, which is 90°.
             CRLHDividend = CRLHrInLon2 - CRLHrInLon1
+            ' The change is taken the short way round, into the range -PI to PI, so a course across
+            ' the 180° meridian points the near way.
+            If CRLHDividend > Math.PI Then CRLHDividend = CRLHDividend - 2.0# * Math.PI
+            If CRLHDividend < -Math.PI Then CRLHDividend = CRLHDividend + 2.0# * Math.PI
             ' Identical start and end give Atan2(0, 0) = 0, so the heading is 0°.
             CRLHTc = Math.Atan2(CRLHDividend, CRLHDivisor)
 
@@ -305,7 +309,8 @@ Module CoordinateCalculations
 
             'Find calculated longitude
             '   Adding PI, taking Mod 2*PI and subtracting PI brings the result back into the -PI to PI range
-            GRLLLCalculatedLon = ((GRLLLrInLon + GRLLLdLon + Math.PI) Mod (2 * Math.PI)) - Math.PI
+            '   (VB Mod keeps the sign of a negative value, so 2*PI is added and Mod taken again first)
+            GRLLLCalculatedLon = (((GRLLLrInLon + GRLLLdLon + Math.PI) Mod (2 * Math.PI) + 2 * Math.PI) Mod (2 * Math.PI)) - Math.PI
 
             'Convert OUTPUT radians to degrees for output values
             GRLLLCalculatedLat = GRLLLConstantToConvertRadians * GRLLLCalculatedLat

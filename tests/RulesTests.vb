@@ -98,6 +98,12 @@ Public Class RulesTests
         Assert.Equal(60.0, Global.TortaTra.CalculateRhumbLineDistance(0, 0, 0, 1), 6)
         Assert.Equal(270.0, Global.TortaTra.CalculateRhumbLineHeading(0, 1, 0, 0), 6)
         Assert.Equal(225.0, Global.TortaTra.CalculateRhumbLineHeading(0, 1, -1, 0), 1)
+        ' Across the 180° meridian the short way is 2° east, and going on west from 179° west passes it
+        Assert.Equal(120.0, Global.TortaTra.CalculateRhumbLineDistance(0, 179, 0, -179), 6)
+        Assert.Equal(90.0, Global.TortaTra.CalculateRhumbLineHeading(0, 179, 0, -179), 6)
+        Dim Latitude, Longitude As Double
+        Global.TortaTra.GenerateRhumbLineLatLong(0, -179, 120, 270, Latitude, Longitude)
+        Assert.Equal(179.0, Longitude, 6)
     End Sub
 
     <Fact>
