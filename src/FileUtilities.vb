@@ -45,9 +45,11 @@ Module FileUtilities
         ' value, such as "create", shows a message and ends the program before any file is
         ' touched. This flag becomes True only after an open succeeds.
         Dim OOFFileIsNowUnlocked As Boolean
+        Dim OOFRetryCount As Integer
 
         'Initialise Variables
         OOFFileIsNowUnlocked = False
+        OOFRetryCount = 0
 
         'Check that the CreateOrAppend variable is set to Create or Append, and then open the output file
         If OOFFileType <> "CREATE" And OOFFileType <> "APPEND" Then
@@ -58,11 +60,13 @@ Module FileUtilities
 
         'Open the output file - loop control reads, "Create the file UNLESS a file lock error is presented; in which
         '   case, wait briefly to let the system process finish, 
-        '   then try AGAIN to open the file. Repeat until the file error no longer exists "
+        '   then try AGAIN to open the file. Repeat (up to 100 times) until the file error no longer exists "
         'This catches any circumstances, including virus-checkers holding the file in use, where there is a locking error.
         Do While OOFFileIsNowUnlocked = False
-            ' Only IOException is retried, with no limit on attempts. The loop ends on success, or
-            ' when a different exception type leaves the routine for the caller.
+            ' Only a plain IOException, the lock error, is retried, up to 100 times (about a second).
+            ' The loop ends on success, or when any other exception, such as a missing folder
+            ' (DirectoryNotFoundException), or a lock that outlasts the retries leaves the routine
+            ' for the caller.
             Try
                 'Create / Append directive
                 If OOFFileType = "CREATE" Then
@@ -76,9 +80,10 @@ Module FileUtilities
                 'Set flag and exit the loop
                 OOFFileIsNowUnlocked = True
             'Catch the File lock I/O exception
-            Catch ex As IOException
+            Catch ex As IOException When ex.GetType() Is GetType(IOException) And OOFRetryCount < 100
                 'Pause briefly to permit a virus-checker / antivirus system scan to complete its job
                 Sleep(10)
+                OOFRetryCount = OOFRetryCount + 1
             End Try
         Loop
     End Sub
@@ -221,7 +226,7 @@ Module FileUtilities
 
     '*******************************************************************************************************************
     '** Procedure displays a standard folder-browsing dialog box and returns a (full path) directory name
-    '**   Inputs: GFoBDStartingDirectory (the root special folder)
+    '**   Inputs: GFoBDStartingDirectory (the root special folder number, or a starting folder path)
     '**           GFoBDRequiredDescription
     '**   Outputs: GFoBDSelectedFolder (the full path directory name selected in the dialogue)
     '**            GFoBDResult (the value of the dialog result - OK / Cancel)
@@ -242,8 +247,12 @@ Module FileUtilities
         'No "make new folder" button
         GFoBDOpenFolderDialog.ShowNewFolderButton = False
 
-        'Set initial directory
-        GFoBDOpenFolderDialog.RootFolder = GFoBDStartingDirectory
+        'Set initial directory: a number is a special folder (17 is My Computer), any other text a folder path
+        If IsNumeric(GFoBDStartingDirectory) Then
+            GFoBDOpenFolderDialog.RootFolder = GFoBDStartingDirectory
+        Else
+            GFoBDOpenFolderDialog.SelectedPath = GFoBDStartingDirectory
+        End If
 
         'Get directory
         Try
@@ -262,9 +271,6 @@ Module FileUtilities
             End If
 
         Catch ex As Exception
-            ' RootFolder is an Environment.SpecialFolder set from a String before the Try. A
-            ' failed conversion of GFoBDStartingDirectory is therefore not reported by this
-            ' handler.
             ErrorParameter(1).ParamName = "GFoBDOpenFolderDialog.SelectedPath"
             ErrorParameter(1).ParamValue = GFoBDOpenFolderDialog.SelectedPath
 

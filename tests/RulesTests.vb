@@ -161,4 +161,10 @@ Public Class RulesTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub OutputFileInAMissingFolderIsNotRetried()
+        Dim Writer As StreamWriter = Nothing
+        Assert.Throws(Of DirectoryNotFoundException)(Sub() Global.TortaTra.OpenOutputFile("CREATE", Path.Combine(Path.GetTempPath(), Path.GetRandomFileName(), "list.txt"), Writer))
+    End Sub
+
 End Class
