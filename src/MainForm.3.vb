@@ -18,7 +18,7 @@ Partial Public Class MainForm
         ' 2048 = 16384 bytes.
         Dim buffer(8 * 2048 + 10) As Byte
         Dim ClientConnection As New System.Net.Sockets.TcpClient()
-        Dim LastLF As Short
+        Dim LastLF As Integer
         Dim NumberOfBytesRead As Integer
         Dim StreamData As String
         Dim SplitMsg As String
@@ -57,14 +57,14 @@ Partial Public Class MainForm
                 DataStream = ClientConnection.GetStream()
                 While DataStream.DataAvailable
                     NumberOfBytesRead = DataStream.Read(buffer, 0, 8 * 2048)
-                    StreamData = System.Text.Encoding.ASCII.GetString(buffer, 0, NumberOfBytesRead)
-                    ' InStrRev is 1-based and gives the position of the final LF in this read.
-                    ' Only the text up to and including it goes on for parsing. For example, a
-                    ' 100-byte read with its last LF at 90 parses 90 bytes and keeps the last 10
-                    ' in SplitMsg to prefix the next read's complete lines.
+                    StreamData = SplitMsg & System.Text.Encoding.ASCII.GetString(buffer, 0, NumberOfBytesRead)
+                    ' InStrRev is 1-based and gives the position of the final LF in the text kept
+                    ' from earlier reads plus this read. Only the text up to and including it goes
+                    ' on for parsing. For example, 100 bytes with the last LF at 90 parse 90 bytes
+                    ' and keep the last 10 in SplitMsg; a read with no LF is all kept.
                     LastLF = InStrRev(StreamData, vbLf)
-                    RemainingData = Strings.Right(StreamData, NumberOfBytesRead - LastLF)
-                    StreamData = SplitMsg & Strings.Left(StreamData, LastLF)
+                    RemainingData = Strings.Right(StreamData, Len(StreamData) - LastLF)
+                    StreamData = Strings.Left(StreamData, LastLF)
                     ProcessBuffer(StreamData)
                     SplitMsg = RemainingData
                 End While

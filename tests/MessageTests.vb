@@ -51,6 +51,26 @@ Public Class MessageTests
             Assert.Equal(2, Form.AircraftDataGrid.RowCount)
             Assert.Equal("RTE LHR JFK", Row(Form, "G-EUUA").Cells("Last Message").Value)
             Assert.Equal("POS N51300W00120 FL350", Row(Form, "G-VROS").Cells("Last Message").Value)
+
+            ' The live feed: a line that arrives over three reads is joined before it is processed.
+            Dim Feed As New TcpListener(Net.IPAddress.Loopback, 30008)
+            Feed.Start()
+            Dim Line = SampleLine(3) & vbCrLf
+            Dim Sender As New Threading.Thread(Sub()
+                                                   Using Program = Feed.AcceptTcpClient()
+                                                       For Each Part In {Line.Substring(0, 20), Line.Substring(20, 20), Line.Substring(40)}
+                                                           Threading.Thread.Sleep(300)
+                                                           Program.GetStream().Write(Text.Encoding.ASCII.GetBytes(Part), 0, Part.Length)
+                                                       Next
+                                                       Threading.Thread.Sleep(500)
+                                                       SetPrivate(Form, "KeepGoing", False)
+                                                   End Using
+                                               End Sub)
+            Sender.Start()
+            SetPrivate(Form, "ExitExecuted", True)                      ' no "Processing Stopped" box
+            CallPrivate(Form, "ProcessRealtimeData")
+            Feed.Stop()
+            Assert.Equal("FREE TEXT: SMOOTH RIDE, NO DELAYS", Row(Form, "EI-DEA").Cells("Last Message").Value)
         Finally
             Form.Dispose()
         End Try
