@@ -221,20 +221,25 @@ Partial Public Class MainForm
 
             Case "Interesting", "Position", "Last Message"
 
+                ' The row is held, not its index: rows removed or re-sorted during the wait below
+                ' move it, and a removed row belongs to no grid.
+                Dim ClickedRow As DataGridViewRow = AircraftDataGrid.Rows(e.RowIndex)
+
                 ' DeleteFromGridTimer runs on this same UI thread, so the wait has to pump
                 ' messages with DoEvents. A plain spin would never let the deletions finish, and
                 ' the flag would never clear.
                 Do While DeleteTimeoutInProgress
                     Application.DoEvents()
                 Loop
+                If ClickedRow.DataGridView Is Nothing Then Exit Sub
 
                 ' Len gives 0 for a Nothing cell value, so both empty and unset cells open
                 ' nothing.
-                If Len(AircraftDataGrid.Rows(e.RowIndex).Cells(AircraftDataGrid.Columns(e.ColumnIndex).Name).Value) > 0 Then
+                If Len(ClickedRow.Cells(AircraftDataGrid.Columns(e.ColumnIndex).Name).Value) > 0 Then
                     ' Every value is read from the grid here on the UI thread and handed over as
                     ' strings, so the new thread never touches the grid. Windows Forms allows that
                     ' only from the thread that created the control.
-                    Dim NewColumn1 As New ThreadDisplayColumnClass(AircraftDataGrid.Columns(e.ColumnIndex).Name, CStr(AircraftDataGrid.Rows(e.RowIndex).Cells("Registration").Value), CStr(AircraftDataGrid.Rows(e.RowIndex).Cells("FlightId").Value), CStr(AircraftDataGrid.Rows(e.RowIndex).Cells("ModeS").Value), CStr(AircraftDataGrid.Rows(e.RowIndex).Cells(AircraftDataGrid.Columns(e.ColumnIndex).Name).Value))
+                    Dim NewColumn1 As New ThreadDisplayColumnClass(AircraftDataGrid.Columns(e.ColumnIndex).Name, CStr(ClickedRow.Cells("Registration").Value), CStr(ClickedRow.Cells("FlightId").Value), CStr(ClickedRow.Cells("ModeS").Value), CStr(ClickedRow.Cells(AircraftDataGrid.Columns(e.ColumnIndex).Name).Value))
                     Dim ThreadDisplayColumn As New Thread(AddressOf NewColumn1.DisplayColumn)
                     ThreadDisplayColumn.Priority = ThreadPriority.BelowNormal
                     ThreadDisplayColumn.Start()

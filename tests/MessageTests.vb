@@ -126,6 +126,16 @@ Public Class MessageTests
             Assert.Equal({"G-VROS"}, Form.AircraftDataGrid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("Registration").Value)))
             Assert.False(CBool(GetPrivate(Form, "DeleteTimeoutInProgress")))
             Assert.Equal("1/1 rows", Form.RowCountLabel.Text)
+
+            ' A double-click that waits for a removal in progress opens nothing for a row it removed.
+            ProcessSampleLines(Form, 0, 3)
+            Row(Form, "G-VROS").Cells("DateTime").Value = Now.AddMinutes(-12)
+            Row(Form, "EI-DEA").Cells("DateTime").Value = Now.AddMinutes(-12)
+            CallPrivate(Form, "CheckForDeletionsTimer_Tick", Nothing, EventArgs.Empty)
+            Dim LastIndex = Form.AircraftDataGrid.RowCount - 1
+            CallPrivate(Form, "AircraftDataGrid_CellMouseDoubleClick", Form.AircraftDataGrid,
+                        New DataGridViewCellMouseEventArgs(Form.AircraftDataGrid.Columns("Last Message").Index, LastIndex, 0, 0, New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0)))
+            Assert.Equal({"G-EUUA"}, Form.AircraftDataGrid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("Registration").Value)))
         Finally
             Form.CheckForDeletionsTimer.Enabled = False
             Form.Dispose()
