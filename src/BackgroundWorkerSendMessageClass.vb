@@ -14,8 +14,10 @@ Public Class BackgroundWorkerSendMessageClass
         Dim ProcessData() As Byte
         Dim ProcessMessage As String
         Dim ProcessBytesRead As Integer
+        ' Text after the last CrLf of a read, which goes ahead of the next read.
+        Dim ProcessRemainder As String = ""
 
-' Loops forever, with a fresh buffer on each pass.
+' Loops until the local client closes, with a fresh buffer on each pass.
 SendMessageLoop:
 
         Try
@@ -28,13 +30,14 @@ SendMessageLoop:
             Dim stream As NetworkStream = LocalClientSocket.GetStream()
             ProcessBytesRead = stream.Read(ProcessData, 0, Math.Min(LocalClientSocket.ReceiveBufferSize, ProcessData.Length))
 
-            ProcessMessage = System.Text.Encoding.ASCII.GetString(ProcessData, 0, ProcessBytesRead)
-            ' Only whole lines are forwarded. For example, "A" & vbCrLf & "B" becomes "A", and the
-            ' trailing "B" is dropped. A read with no CrLf, including an empty read, makes
-            ' Substring throw, so that pass sends nothing.
-            ProcessMessage = ProcessMessage.Substring(0, ProcessMessage.LastIndexOf("" & vbCrLf))
+            ' A read of no bytes means the local client has closed, which ends the relay.
+            If ProcessBytesRead = 0 Then Exit Sub
 
-            ProcessMessage = ProcessMessage + vbCrLf
+            ProcessMessage = ProcessRemainder & System.Text.Encoding.ASCII.GetString(ProcessData, 0, ProcessBytesRead)
+            ' Only whole lines are forwarded. For example, "A" & vbCrLf & "B" sends "A" & vbCrLf,
+            ' and the trailing "B" goes ahead of the next read. A read with no CrLf sends nothing.
+            ProcessRemainder = Split(ProcessMessage, vbCrLf)(UBound(Split(ProcessMessage, vbCrLf)))
+            ProcessMessage = ProcessMessage.Substring(0, ProcessMessage.Length - ProcessRemainder.Length)
 
             ProcessData = System.Text.Encoding.ASCII.GetBytes(ProcessMessage)
 

@@ -42,6 +42,9 @@ Public Class ThreadServerClass
             ServerSocket = ServerListener.AcceptTcpClient()
         End While
 
+        ' Text after the last <CR><LF> of a read, which goes ahead of the next read.
+        Dim ClientRemainder As String = ""
+
         While True
 
             Try
@@ -56,16 +59,15 @@ Public Class ThreadServerClass
                 Dim ClientString As String = ""
                 Dim ClientBytesRead As Integer = 0
                 ClientBytesRead = ClientStream.Read(ClientBuffer, 0, ClientBuffer.Length)
+                ' A read of no bytes means the source has closed, which ends the relay.
+                If ClientBytesRead = 0 Then Exit While
                 ' ASCII decoding turns any byte above 127 into "?".
-                ClientString = System.Text.Encoding.ASCII.GetString(ClientBuffer, 0, ClientBytesRead)
+                ClientString = ClientRemainder & System.Text.Encoding.ASCII.GetString(ClientBuffer, 0, ClientBytesRead)
                 '
-                '   Strip everything from the last <CR><LF>
+                '   Keep everything from the last <CR><LF> for the next read, and send the whole lines
                 '
-                ClientString = ClientString.Substring(0, ClientString.LastIndexOf(vbNewLine))
-                '
-                '   Add <CR><LF> to last line
-                '
-                ClientString = ClientString & vbNewLine
+                ClientRemainder = Split(ClientString, vbNewLine)(UBound(Split(ClientString, vbNewLine)))
+                ClientString = ClientString.Substring(0, ClientString.Length - ClientRemainder.Length)
                 '
                 '   Convert to a byte
                 '

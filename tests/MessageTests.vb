@@ -177,9 +177,38 @@ Public Class MessageTests
             Dim Refreshed = Reader.ReadLine()
             Assert.StartsWith("MSG,3,1,2,4005C1,", Refreshed)
             Assert.EndsWith(",,0,,,51.35000,-0.25000,,,0,0,0,0", Refreshed)
+
+            ' A line that reaches the relay in two reads goes on whole.
+            For Each Part In {"MSG,3,1,2,4005C1,", "1" & vbCrLf}
+                Own.GetStream().Write(Text.Encoding.ASCII.GetBytes(Part), 0, Part.Length)
+                Threading.Thread.Sleep(300)
+            Next
+            Assert.Equal("MSG,3,1,2,4005C1,1", Reader.ReadLine())
         Finally
             Form.Dispose()
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub ThreadServerRelaysLinesSplitAcrossReads()
+        Dim Listener As New TcpListener(Net.IPAddress.Loopback, 0)
+        Listener.Start()
+        Dim Port = CType(Listener.LocalEndpoint, Net.IPEndPoint).Port
+        Listener.Stop()
+        Dim Relay As New Threading.Thread(AddressOf New Global.TortaTra.ThreadServerClass("127.0.0.1", Port).StartServer) With {.IsBackground = True}
+        Relay.Start()
+        Threading.Thread.Sleep(500)
+        Using Source As New TcpClient("127.0.0.1", Port), Destination As New TcpClient("127.0.0.1", Port)
+            Threading.Thread.Sleep(300)
+            For Each Part In {"ONE" & vbCrLf & "TW", "O", vbCrLf}
+                Source.GetStream().Write(Text.Encoding.ASCII.GetBytes(Part), 0, Part.Length)
+                Threading.Thread.Sleep(300)
+            Next
+            Dim Reader As New StreamReader(Destination.GetStream())
+            Reader.BaseStream.ReadTimeout = 5000
+            Assert.Equal({"ONE", "TWO"}, {Reader.ReadLine(), Reader.ReadLine()})
+        End Using
+        Assert.True(Relay.Join(5000))
     End Sub
 
     Private Shared Sub WaitFor(Condition As Func(Of Boolean))
