@@ -415,6 +415,23 @@ Public Class OptionsForm
 
         ' With no changes, only window position and size are saved below.
         If OptionsChangesMade Then
+            ' The numbers are checked before anything is stored, so a Save that stops on invalid
+            ' input leaves the settings and the columns as they were.
+            If DeleteTimeoutNumericUpDown.Value < 1 Then
+                MsgBox("Timeout can not be 0", vbExclamation, "BS Acars Aircraft List v0.15")
+                Exit Sub
+            End If
+            ' IsNumeric and CDbl use the current culture, so the decimal separator follows the
+            ' user's regional settings.
+            If Not IsNumeric(LatitudeTextBox.Text) Then
+                MsgBox("Latitude must be a number e.g. -12.345", vbExclamation, "BS Acars Aircraft List v0.15")
+                Exit Sub
+            End If
+            If Not IsNumeric(LongitudeTextBox.Text) Then
+                MsgBox("Longitude must be a number e.g. 123.456", vbExclamation, "BS Acars Aircraft List v0.15")
+                Exit Sub
+            End If
+
             ' save options
             For idx As Integer = 0 To 18
                 ' Any state other than Unchecked counts as visible, so an Indeterminate item is
@@ -441,28 +458,11 @@ Public Class OptionsForm
             My.Settings.ConfigurationFilename = OptionsConfigurationFilename
 
             ' extract numerics
-            If DeleteTimeoutNumericUpDown.Value < 1 Then
-                MsgBox("Timeout can not be 0", vbExclamation, "BS Acars Aircraft List v0.15")
-                Exit Sub
-            End If
             ' The control has no decimal places and a maximum of 999999, so the value fits an
             ' Integer.
             My.Settings.DeleteTimeout = CInt(DeleteTimeoutNumericUpDown.Value)
-
-            ' IsNumeric and CDbl use the current culture, so the decimal separator follows the
-            ' user's regional settings.
-            If IsNumeric(LatitudeTextBox.Text) Then
-                My.Settings.HomeLatitude = CDbl(LatitudeTextBox.Text)
-            Else
-                MsgBox("Latitude must be a number e.g. -12.345", vbExclamation, "BS Acars Aircraft List v0.15")
-                Exit Sub
-            End If
-            If IsNumeric(LongitudeTextBox.Text) Then
-                My.Settings.HomeLongitude = CDbl(LongitudeTextBox.Text)
-            Else
-                MsgBox("Longitude must be a number e.g. 123.456", vbExclamation, "BS Acars Aircraft List v0.15")
-                Exit Sub
-            End If
+            My.Settings.HomeLatitude = CDbl(LatitudeTextBox.Text)
+            My.Settings.HomeLongitude = CDbl(LongitudeTextBox.Text)
 
             ' Only the Basestation choice is stored. The log-file feed is implied when it is
             ' False.
@@ -490,8 +490,8 @@ Public Class OptionsForm
 
     Private Sub OptionsCancelButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OptionsCancelButton.Click
 
-        ' Cancel does not call My.Settings.Save. Any values written in memory by an earlier failed
-        ' Save are left as they are.
+        ' Cancel does not call My.Settings.Save, and a Save that stopped on invalid input wrote
+        ' nothing, so the settings stay as they were.
         If OptionsChangesMade Then
             MsgBox("Changes discarded", vbInformation, "BS Acars Aircraft List v0.15")
         End If

@@ -35,6 +35,31 @@ Public Class OptionsTests
     End Sub
 
     <Fact>
+    Public Sub OptionsSaveWithABadNumberStoresNothingAndCancelKeepsTheOldSettings()
+        Dim Form = OpenMainForm()
+        Try
+            Dim Database = Settings.BasestationDatabaseFilename
+            Form.OptionsButton.PerformClick()
+            Dim Options = Global.TortaTra.My.MyProject.Forms.OptionsForm
+            SetPrivate(Options, "OptionsBasestationSQBFilename", "/data/Other.sqb")
+            Options.ColumnsCheckedListBox.SetItemChecked(7, False)
+            Options.LatitudeTextBox.Text = "52.5"
+            Options.LongitudeTextBox.Text = "west"
+            Assert.Equal(1, CloseMessageBoxes(Sub() Options.OptionsSaveButton.PerformClick()))
+            Assert.True(Options.Visible)
+            Assert.Equal(1, CloseMessageBoxes(Sub() Options.OptionsCancelButton.PerformClick()))
+
+            Assert.Equal(Database, Settings.BasestationDatabaseFilename)
+            Assert.Equal(51.47, Settings.HomeLatitude)
+            Assert.Equal("", Settings.ColumnVisible)
+            Assert.True(Global.TortaTra.DataGridColumnsArray(7).Visible)
+            Assert.True(Form.AircraftDataGrid.Columns("SerialNo").Visible)
+        Finally
+            Form.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub VROptionsOffersPort50003AndSaveStoresPortAndSendMode()
         Dim Form = OpenMainForm()
         Try

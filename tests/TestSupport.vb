@@ -93,6 +93,25 @@ Friend Module TestSupport
         Next
     End Sub
 
+    ''' <summary>Runs Action and closes each message box it opens; returns how many were closed.</summary>
+    Public Function CloseMessageBoxes(Action As Action) As Integer
+        Dim Closed = 0
+        Dim Closer As New Timer With {.Interval = 100}
+        AddHandler Closer.Tick, Sub()
+                                    For Each Box In Application.OpenForms.Cast(Of Form).Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
+                                        Box.Close()
+                                        Closed += 1
+                                    Next
+                                End Sub
+        Closer.Start()
+        Try
+            Action()
+        Finally
+            Closer.Dispose()
+        End Try
+        Return Closed
+    End Function
+
     Public Function CallPrivate(Target As Object, Name As String, ParamArray Args() As Object) As Object
         Return Target.GetType().GetMethod(Name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Target, Args)
     End Function
