@@ -493,6 +493,7 @@ Partial Public Class MainForm
             ' and LastLogFileRecordRead left at 0.
             If ProcessNewFileAnswer <> DialogResult.OK Then             ' If no file was selected then display a warning and exit the procedure otherwise drop through to process the selected file
                 OptionsButton.Enabled = True
+                VROptionsButton.Enabled = True
                 StartButton.Text = "Start"
                 StartButton.Enabled = True
                 StopButton.Enabled = False

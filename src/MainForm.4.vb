@@ -155,11 +155,12 @@ Partial Public Class MainForm
             Do While DeleteTimeoutInProgress = True
                 Application.DoEvents()
             Loop
-            ' Only highlighted rows are reset. A row with no ModeS goes back to MissingDataColour
-            ' and the scan continues; the first one with a ModeS ends the scan.
+            ' Only highlighted rows are reset. A missing-data row, which carries a placeholder ModeS
+            ' and one of the dummy ids counting down from 10000000, goes back to MissingDataColour
+            ' and the scan continues; the first other row ends the scan.
             For i = 0 To AircraftDataGrid.RowCount - 1                                                                 'Reset all rows to original colour scheme
                 If AircraftDataGrid.Rows(i).DefaultCellStyle.BackColor = HighlightedColour Then
-                    If Len(AircraftDataGrid.Rows(i).Cells("Modes").Value) = 0 Then
+                    If CInt(AircraftDataGrid.Rows(i).Cells("AircraftId").Value) >= DummyAircraftId Then
                         AircraftDataGrid.Rows(i).DefaultCellStyle.BackColor = MissingDataColour
                     Else
                         AircraftDataGrid.Rows(i).DefaultCellStyle.BackColor = DefaultBackColour

@@ -302,7 +302,7 @@ Partial Public Class MainForm
 
             For BlackBoxIndex = 0 To AircraftDataGrid.RowCount - 1
                 If AircraftDataGrid.Rows(BlackBoxIndex).Cells("Misc").Value = "POSITION" Then
-                    SendMessageCount = 1
+                    SendMessageCount += 1
                     ' The fields are: message type 3, session 1, aircraft id, hex ident from ModeS
                     ' and flight id. Then come two date and time pairs, an empty callsign,
                     ' altitude 0, empty speed and track, latitude and longitude, empty vertical
