@@ -36,7 +36,7 @@ SendMessageLoop:
             ProcessMessage = ProcessRemainder & System.Text.Encoding.ASCII.GetString(ProcessData, 0, ProcessBytesRead)
             ' Only whole lines are forwarded. For example, "A" & vbCrLf & "B" sends "A" & vbCrLf,
             ' and the trailing "B" goes ahead of the next read. A read with no CrLf sends nothing.
-            ProcessRemainder = Split(ProcessMessage, vbCrLf)(UBound(Split(ProcessMessage, vbCrLf)))
+            ProcessRemainder = Split(ProcessMessage, vbCrLf).Last()
             ProcessMessage = ProcessMessage.Substring(0, ProcessMessage.Length - ProcessRemainder.Length)
 
             ProcessData = System.Text.Encoding.ASCII.GetBytes(ProcessMessage)

@@ -66,7 +66,7 @@ Public Class ThreadServerClass
                 '
                 '   Keep everything from the last <CR><LF> for the next read, and send the whole lines
                 '
-                ClientRemainder = Split(ClientString, vbNewLine)(UBound(Split(ClientString, vbNewLine)))
+                ClientRemainder = Split(ClientString, vbNewLine).Last()
                 ClientString = ClientString.Substring(0, ClientString.Length - ClientRemainder.Length)
                 '
                 '   Convert to a byte
