@@ -58,10 +58,7 @@ Public Class MessageTests
             Dim Line = SampleLine(3) & vbCrLf
             Dim Sender As New Threading.Thread(Sub()
                                                    Using Program = Feed.AcceptTcpClient()
-                                                       For Each Part In {Line.Substring(0, 20), Line.Substring(20, 20), Line.Substring(40)}
-                                                           Threading.Thread.Sleep(300)
-                                                           Program.GetStream().Write(Text.Encoding.ASCII.GetBytes(Part), 0, Part.Length)
-                                                       Next
+                                                       SendInParts(Program, Line.Substring(0, 20), Line.Substring(20, 20), Line.Substring(40))
                                                        Threading.Thread.Sleep(500)
                                                        SetPrivate(Form, "KeepGoing", False)
                                                    End Using
@@ -148,10 +145,7 @@ Public Class MessageTests
         Dim Form = OpenMainForm()
         Try
             LoadAsStartDoes(Form)
-            Dim Listener As New TcpListener(Net.IPAddress.Loopback, 0)
-            Listener.Start()
-            Dim Port = CType(Listener.LocalEndpoint, Net.IPEndPoint).Port
-            Listener.Stop()
+            Dim Port = FreePort()
             ' As Start does: the relay server, a two-second wait, then the program's own client.
             Form.BackgroundWorkerServer.RunWorkerAsync(New Global.TortaTra.BackgroundWorkerServerClass With {.InputIPAddress = "127.0.0.1", .InputPortNumber = CStr(Port)})
             Global.TortaTra.Sleep(2000)
@@ -179,10 +173,7 @@ Public Class MessageTests
             Assert.EndsWith(",,0,,,51.35000,-0.25000,,,0,0,0,0", Refreshed)
 
             ' A line that reaches the relay in two reads goes on whole.
-            For Each Part In {"MSG,3,1,2,4005C1,", "1" & vbCrLf}
-                Own.GetStream().Write(Text.Encoding.ASCII.GetBytes(Part), 0, Part.Length)
-                Threading.Thread.Sleep(300)
-            Next
+            SendInParts(Own, "MSG,3,1,2,4005C1,", "1" & vbCrLf)
             Assert.Equal("MSG,3,1,2,4005C1,1", Reader.ReadLine())
         Finally
             Form.Dispose()
@@ -191,24 +182,33 @@ Public Class MessageTests
 
     <Fact>
     Public Sub ThreadServerRelaysLinesSplitAcrossReads()
-        Dim Listener As New TcpListener(Net.IPAddress.Loopback, 0)
-        Listener.Start()
-        Dim Port = CType(Listener.LocalEndpoint, Net.IPEndPoint).Port
-        Listener.Stop()
+        Dim Port = FreePort()
         Dim Relay As New Threading.Thread(AddressOf New Global.TortaTra.ThreadServerClass("127.0.0.1", Port).StartServer) With {.IsBackground = True}
         Relay.Start()
         Threading.Thread.Sleep(500)
         Using Source As New TcpClient("127.0.0.1", Port), Destination As New TcpClient("127.0.0.1", Port)
             Threading.Thread.Sleep(300)
-            For Each Part In {"ONE" & vbCrLf & "TW", "O", vbCrLf}
-                Source.GetStream().Write(Text.Encoding.ASCII.GetBytes(Part), 0, Part.Length)
-                Threading.Thread.Sleep(300)
-            Next
+            SendInParts(Source, "ONE" & vbCrLf & "TW", "O", vbCrLf)
             Dim Reader As New StreamReader(Destination.GetStream())
             Reader.BaseStream.ReadTimeout = 5000
             Assert.Equal({"ONE", "TWO"}, {Reader.ReadLine(), Reader.ReadLine()})
         End Using
         Assert.True(Relay.Join(5000))
+    End Sub
+
+    Private Shared Function FreePort() As Integer
+        Dim Listener As New TcpListener(Net.IPAddress.Loopback, 0)
+        Listener.Start()
+        FreePort = CType(Listener.LocalEndpoint, Net.IPEndPoint).Port
+        Listener.Stop()
+    End Function
+
+    ''' <summary>Writes each part with a pause after it, so that each arrives in a read of its own.</summary>
+    Private Shared Sub SendInParts(Client As TcpClient, ParamArray Parts() As String)
+        For Each Part In Parts
+            Client.GetStream().Write(Text.Encoding.ASCII.GetBytes(Part), 0, Part.Length)
+            Threading.Thread.Sleep(300)
+        Next
     End Sub
 
     Private Shared Sub WaitFor(Condition As Func(Of Boolean))
