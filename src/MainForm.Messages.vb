@@ -46,9 +46,9 @@ Partial Public Class MainForm
         System.Windows.Forms.Application.DoEvents()
         KeepGoing = True
         Try
-            CheckForDeletionsTimer.Interval = 60100
+            CheckForDeletionsTimer.Interval = DELETETIMEOUTPERIOD
             CheckForDeletionsTimer.Enabled = True
-            RefreshTimer.Interval = 180000   ' 180 seconds = 3 minutes
+            RefreshTimer.Interval = REFRESHINTERVAL   ' 180 seconds = 3 minutes
             RefreshTimer.Enabled = True
             ' The loop polls instead of blocking so that DoEvents keeps the form responsive and
             ' lets the Stop button clear KeepGoing.

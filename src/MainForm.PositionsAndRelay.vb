@@ -44,7 +44,7 @@ Partial Public Class MainForm
                 If InNorthSouth = "S" Then OutLatitude = OutLatitude * -1
                 If InEastWest = "W" Then OutLongitude = OutLongitude * -1
 
-                If CalculateRhumbLineDistance(HomeLatitude, HomeLongitude, OutLatitude, OutLongitude) < 300 Then
+                If CalculateRhumbLineDistance(HomeLatitude, HomeLongitude, OutLatitude, OutLongitude) < SENSIBLEPOSITIONDISTANCE Then
                     Return True
                 Else
                     Return False
@@ -61,7 +61,7 @@ Partial Public Class MainForm
                     If InNorthSouth = "S" Then OutLatitude = OutLatitude * -1
                     If InEastWest = "W" Then OutLongitude = OutLongitude * -1
 
-                    If CalculateRhumbLineDistance(HomeLatitude, HomeLongitude, OutLatitude, OutLongitude) < 300 Then
+                    If CalculateRhumbLineDistance(HomeLatitude, HomeLongitude, OutLatitude, OutLongitude) < SENSIBLEPOSITIONDISTANCE Then
                         Return True
                     Else
                         Return False
@@ -97,7 +97,7 @@ Partial Public Class MainForm
                 If InNorthSouth = "S" Then OutLatitude = OutLatitude * -1
                 If InEastWest = "W" Then OutLongitude = OutLongitude * -1
 
-                If CalculateRhumbLineDistance(HomeLatitude, HomeLongitude, OutLatitude, OutLongitude) < 300 Then
+                If CalculateRhumbLineDistance(HomeLatitude, HomeLongitude, OutLatitude, OutLongitude) < SENSIBLEPOSITIONDISTANCE Then
                     Return True
                 Else
                     Return False
@@ -118,7 +118,7 @@ Partial Public Class MainForm
             If InNorthSouth = "S" Then OutLatitude = OutLatitude * -1
             If InEastWest = "W" Then OutLongitude = OutLongitude * -1
 
-            If CalculateRhumbLineDistance(HomeLatitude, HomeLongitude, OutLatitude, OutLongitude) < 300 Then
+            If CalculateRhumbLineDistance(HomeLatitude, HomeLongitude, OutLatitude, OutLongitude) < SENSIBLEPOSITIONDISTANCE Then
                 Return True
             End If
         End If
@@ -133,7 +133,7 @@ Partial Public Class MainForm
             If InNorthSouth = "S" Then OutLatitude = OutLatitude * -1
             If InEastWest = "W" Then OutLongitude = OutLongitude * -1
 
-            If CalculateRhumbLineDistance(HomeLatitude, HomeLongitude, OutLatitude, OutLongitude) < 300 Then
+            If CalculateRhumbLineDistance(HomeLatitude, HomeLongitude, OutLatitude, OutLongitude) < SENSIBLEPOSITIONDISTANCE Then
                 Return True
             End If
         End If
@@ -149,7 +149,7 @@ Partial Public Class MainForm
             If InNorthSouth = "S" Then OutLatitude = OutLatitude * -1
             If InEastWest = "W" Then OutLongitude = OutLongitude * -1
 
-            If CalculateRhumbLineDistance(HomeLatitude, HomeLongitude, OutLatitude, OutLongitude) < 300 Then
+            If CalculateRhumbLineDistance(HomeLatitude, HomeLongitude, OutLatitude, OutLongitude) < SENSIBLEPOSITIONDISTANCE Then
                 Return True
             End If
         End If

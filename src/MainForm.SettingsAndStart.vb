@@ -16,8 +16,8 @@ Partial Public Class MainForm
         TempColumnString = ""                                                   ' Initialise the column widths saved settings string
         ' The count of 19 columns here must match the UBound check of 18 in LoadDataGridSettings,
         ' otherwise every saved layout is discarded on the next start.
-        My.Settings.NumberOfUserColumns = 19
-        For i = 0 To 18                                                         ' Loop round each of the datagrid columns
+        My.Settings.NumberOfUserColumns = NUMBEROFUSERCOLUMNS
+        For i = 0 To NUMBEROFUSERCOLUMNS - 1                                    ' Loop round each of the datagrid columns
             TempColumnString = TempColumnString & AircraftDataGrid.Columns(i).Width & ","
         Next i                                                                  ' Loop round for next datagrid column width to save
         ' Each loop leaves a comma after the last value, e.g. "80,120,". Left over, it would make
@@ -26,8 +26,8 @@ Partial Public Class MainForm
         My.Settings.ColumnWidths = TempColumnString
 
         TempColumnString = ""                                                   ' Initialise the column order saved settings string
-        For i = 0 To 18                                                         ' Loop round each of the datagrid columns
-            For j = 0 To 18                                                     ' Then loop round each of the datagrid columns to find in displayindex order
+        For i = 0 To NUMBEROFUSERCOLUMNS - 1                                    ' Loop round each of the datagrid columns
+            For j = 0 To NUMBEROFUSERCOLUMNS - 1                                ' Then loop round each of the datagrid columns to find in displayindex order
                 ' The saved order string lists column numbers by display position. For example,
                 ' "3,0,1,..." means column 3 is shown first, and LoadDataGridSettings reverses
                 ' this by setting Columns(3).DisplayIndex = 0.
@@ -41,7 +41,7 @@ Partial Public Class MainForm
         My.Settings.ColumnOrder = TempColumnString
 
         TempColumnString = ""                                                   ' Initialise the column visibility saved settings string
-        For i = 0 To 18                                                         ' Loop round each of the datagrid columns
+        For i = 0 To NUMBEROFUSERCOLUMNS - 1                                    ' Loop round each of the datagrid columns
             ' Visible is written as "True" or "False" and is read back by implicit conversion
             ' under Option Strict Off in LoadDataGridSettings.
             TempColumnString = TempColumnString & AircraftDataGrid.Columns(i).Visible & ","
@@ -122,7 +122,7 @@ Partial Public Class MainForm
                 ' Only the width string is checked for 19 entries. The order and visibility
                 ' strings are expected to match because ExitApplication writes all three together.
                 ' A mismatch clears all three so the defaults remain.
-                If UBound(SplitSettingsStrings) <> 18 Then
+                If UBound(SplitSettingsStrings) <> NUMBEROFUSERCOLUMNS - 1 Then
                     My.Settings.ColumnWidths = ""
                     My.Settings.ColumnOrder = ""
                     My.Settings.ColumnVisible = ""

@@ -77,7 +77,7 @@ Module MainModule
     ''' <summary>
     ''' An upper bound of 26 gives 27 entries. The initialiser fills 0 to 25.
     ''' </summary>
-    Public DataGridColumnsArray(26) As GridColumnsStructure
+    Public DataGridColumnsArray(NUMBEROFGRIDCOLUMNS) As GridColumnsStructure
 
     Public Structure ImageStructure
         Public Name As String

@@ -95,7 +95,7 @@ Public Class OptionsForm
             ' Only the first 19 entries are applied. A shorter saved list leaves the remaining
             ' items at the checked default set by InitialiseCheckedListBox, and extra entries are
             ' ignored.
-            For Idx As Integer = 0 To Math.Min(UBound(ColumnsVisibleArray), 18)
+            For Idx As Integer = 0 To Math.Min(UBound(ColumnsVisibleArray), MainModule.NUMBEROFUSERCOLUMNS - 1)
                 ' CBool accepts the "True"/"False" text written by Save. Any other entry throws
                 ' and aborts the load.
                 If CBool(ColumnsVisibleArray(Idx)) Then
@@ -363,7 +363,7 @@ Public Class OptionsForm
 
         ' Item order must match DataGridColumnsArray indexes 0 to 18, because visibility is read
         ' and saved by position. Items start checked, so columns without a saved entry are shown.
-        For idx As Integer = 0 To 18
+        For idx As Integer = 0 To MainModule.NUMBEROFUSERCOLUMNS - 1
             ColumnsCheckedListBox.Items.Add(MainModule.DataGridColumnsArray(idx).ColumnName, True)
         Next
     End Sub
@@ -433,7 +433,7 @@ Public Class OptionsForm
             End If
 
             ' save options
-            For idx As Integer = 0 To 18
+            For idx As Integer = 0 To MainModule.NUMBEROFUSERCOLUMNS - 1
                 ' Any state other than Unchecked counts as visible, so an Indeterminate item is
                 ' saved as shown.
                 If ColumnsCheckedListBox.GetItemCheckState(idx) <> CheckState.Unchecked Then

@@ -682,7 +682,7 @@ Module SQLiteDatabaseUtilities
             '
             '   You must repeat or bail out
             '
-            If EDErrorCount > 100 Then
+            If EDErrorCount > DATABASELOCKEDTHRESHOLD Then
                 ' A reader exists only once an "ExecuteReader" has succeeded, and a command only
                 ' after the Open, so each is closed only when it is there.
                 If EDSQLReader IsNot Nothing Then
