@@ -16,25 +16,25 @@ Module ErrorUtilities
     Public Sub ProcessErrorMessage(ByVal Originator As String, ByVal ErrorMessage As String)
 
         Dim i As Integer
-        Dim MyString As String
+        Dim ErrorText As String
 
-        MyString = ""
+        ErrorText = ""
         'Start of ErrorParameters table
-        MyString = "BS Acars Aircraft List v0.15" & " - " & "PROCESSING ERROR" & vbCrLf
-        MyString = MyString & "Error " & ErrorMessage & vbCrLf
-        MyString = MyString & Originator & vbCrLf
+        ErrorText = "BS Acars Aircraft List v0.15" & " - " & "PROCESSING ERROR" & vbCrLf
+        ErrorText = ErrorText & "Error " & ErrorMessage & vbCrLf
+        ErrorText = ErrorText & Originator & vbCrLf
 
         'Print out in rows
         For i = 1 To UBound(ErrorParameter)
             ' Slots with an empty name are skipped, and slot 0 is never printed.
             If ErrorParameter(i).ParamName <> "" Then
-                MyString = MyString & ErrorParameter(i).ParamName & "= " & ErrorParameter(i).ParamValue & vbCrLf
+                ErrorText = ErrorText & ErrorParameter(i).ParamName & "= " & ErrorParameter(i).ParamValue & vbCrLf
             End If
 
         Next
 
         'Show the dialog box
-        MsgBox(MyString, vbExclamation, "BS Acars Aircraft List v0.15")
+        MsgBox(ErrorText, vbExclamation, "BS Acars Aircraft List v0.15")
 
         End
 

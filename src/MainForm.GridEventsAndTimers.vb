@@ -239,8 +239,8 @@ Partial Public Class MainForm
                     ' Every value is read from the grid here on the UI thread and handed over as
                     ' strings, so the new thread never touches the grid. Windows Forms allows that
                     ' only from the thread that created the control.
-                    Dim NewColumn1 As New ThreadDisplayColumnClass(AircraftDataGrid.Columns(e.ColumnIndex).Name, CStr(ClickedRow.Cells("Registration").Value), CStr(ClickedRow.Cells("FlightId").Value), CStr(ClickedRow.Cells("ModeS").Value), CStr(ClickedRow.Cells(AircraftDataGrid.Columns(e.ColumnIndex).Name).Value))
-                    Dim ThreadDisplayColumn As New Thread(AddressOf NewColumn1.DisplayColumn)
+                    Dim ColumnToDisplay As New ThreadDisplayColumnClass(AircraftDataGrid.Columns(e.ColumnIndex).Name, CStr(ClickedRow.Cells("Registration").Value), CStr(ClickedRow.Cells("FlightId").Value), CStr(ClickedRow.Cells("ModeS").Value), CStr(ClickedRow.Cells(AircraftDataGrid.Columns(e.ColumnIndex).Name).Value))
+                    Dim ThreadDisplayColumn As New Thread(AddressOf ColumnToDisplay.DisplayColumn)
                     ThreadDisplayColumn.Priority = ThreadPriority.BelowNormal
                     ThreadDisplayColumn.Start()
                 End If
@@ -299,7 +299,7 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub DeleteFromGridTimer_Tick(sender As Object, e As EventArgs) Handles DeleteFromGridTimer.Tick
 
-        Dim KeepLooping As Boolean
+        Dim DeletionsComplete As Boolean
         Dim FoundDateTime As Date
         Dim RowToDelete As DataGridViewRow = Nothing
         Dim TimeNow As Date = Now()
@@ -310,13 +310,13 @@ Partial Public Class MainForm
             ' The timer is disabled first because the DoEvents calls below pump messages, and a
             ' second tick must not start another scan over a grid that is being changed.
             DeleteFromGridTimer.Enabled = False
-            KeepLooping = False
+            DeletionsComplete = False
 
             If AircraftDataGrid.RowCount > 0 Then
-                ' KeepLooping is set True to end the loop. That happens either when a full pass
+                ' DeletionsComplete is set True to end the loop. That happens either when a full pass
                 ' reaches the last row without removing anything, or when the grid is empty. With
                 ' 3 stale rows this takes 4 passes.
-                Do Until KeepLooping
+                Do Until DeletionsComplete
 
                     ' Only one row is removed per pass, then the scan starts again from row 0.
                     ' Remove shifts every later row up one index, so a For that carried on would
@@ -335,14 +335,14 @@ Partial Public Class MainForm
                             Exit For
                         Else
                             If i = AircraftDataGrid.RowCount - 1 Then
-                                KeepLooping = True
+                                DeletionsComplete = True
                             End If
                         End If
 
                     Next
 
                     If AircraftDataGrid.RowCount = 0 Then
-                        KeepLooping = True
+                        DeletionsComplete = True
                     End If
 
                     RowCountLabel.Text = NumberOfVisibleRows() & "/" & AircraftDataGrid.RowCount & " rows"

@@ -146,16 +146,16 @@ Partial Public Class MainForm
         Dim Registration As String = ""
         Dim NewRegistration As String = ""
         Dim MessageGeneratedAt As String = ""
-        Dim FromDestination As String = ""
-        Dim MessageType As String = ""
+        Dim AcarsType As String = ""
+        Dim AirlineIATA As String = ""
         Dim CallSignDetails As String = ""
         Dim [From] As String = ""
         Dim ToDestination As String = ""
-        Dim Latitude As String = ""
-        Dim AircraftAltitude As String = ""
-        Dim AircraftTrack As String = ""
-        Dim AircraftSpeed As String = ""
-        Dim ETADate As String = ""
+        Dim LatitudeIndicator As String = ""
+        Dim LatitudeText As String = ""
+        Dim LongitudeIndicator As String = ""
+        Dim LongitudeText As String = ""
+        Dim ETAAirport As String = ""
         Dim ETATime As String = ""
         Dim InterestingInformation As String = ""
         Dim LastMessage As String = ""
@@ -166,8 +166,8 @@ Partial Public Class MainForm
         Dim FullPositionString As String = ""
         Dim ValidRegistration As Boolean = False
         Dim PositionReportAvailable As String = ""
-        Dim Latitude2 As Double = 0.0
-        Dim Longitude2 As Double = 0.0
+        Dim Latitude As Double = 0.0
+        Dim Longitude As Double = 0.0
         Dim RecentDistance As Double = 0.0
         Dim RecentBearing As Double = 0.0
         Dim RecentPositionString As String = ""
@@ -190,11 +190,11 @@ Partial Public Class MainForm
             If (UBound(StringArray) > 8) Then
                 MessageGeneratedAt = StringArray(1)
                 Registration = StringArray(4)
-                FromDestination = StringArray(6)
+                AcarsType = StringArray(6)
                 CallSignDetails = StringArray(9)
-                ' The message type is taken from the first two characters of the callsign details
+                ' The airline code is taken from the first two characters of the callsign details
                 ' field.
-                MessageType = Strings.Left(CallSignDetails, 2)
+                AirlineIATA = Strings.Left(CallSignDetails, 2)
                 If (UBound(StringArray) > 9) Then
                     LastMessage = StringArray(10)
                 End If
@@ -223,28 +223,28 @@ Partial Public Class MainForm
                 End If
                 ' add the entry if not seen before, just update the existing entry as well as the dates ... sort the datagrid
                 If Len(LastMessage) > 0 Then
-                    RouteInformationFound = ExtractRouteInformation(FromDestination, MessageType, LastMessage, [From], ToDestination)
-                    PositionInformationFound = ExtractPositionInformation(FromDestination, MessageType, LastMessage, Latitude, AircraftAltitude, AircraftTrack, AircraftSpeed)
+                    RouteInformationFound = ExtractRouteInformation(AcarsType, AirlineIATA, LastMessage, [From], ToDestination)
+                    PositionInformationFound = ExtractPositionInformation(AcarsType, AirlineIATA, LastMessage, LatitudeIndicator, LatitudeText, LongitudeIndicator, LongitudeText)
                     If PositionInformationFound Then
-                        If ConvertPositionTextToDouble(AircraftAltitude, Latitude, AircraftSpeed, AircraftTrack, Latitude2, Longitude2) Then
-                            RecentPositionString = FormatNumber(Latitude2, 3) & " " & FormatNumber(Longitude2, 3)
-                            RecentBearing = CoordinateCalculations.CalculateRhumbLineHeading(HomeLatitude, HomeLongitude, Latitude2, Longitude2)
-                            RecentDistance = CoordinateCalculations.CalculateRhumbLineDistance(HomeLatitude, HomeLongitude, Latitude2, Longitude2)
+                        If ConvertPositionTextToDouble(LatitudeText, LatitudeIndicator, LongitudeText, LongitudeIndicator, Latitude, Longitude) Then
+                            RecentPositionString = FormatNumber(Latitude, 3) & " " & FormatNumber(Longitude, 3)
+                            RecentBearing = CoordinateCalculations.CalculateRhumbLineHeading(HomeLatitude, HomeLongitude, Latitude, Longitude)
+                            RecentDistance = CoordinateCalculations.CalculateRhumbLineDistance(HomeLatitude, HomeLongitude, Latitude, Longitude)
                             ' The bearing is rounded and padded to three digits, for example 45.4
                             ' becomes "045°".
                             FullPositionString = FormatNumber(RecentBearing, 0).PadLeft(3, "0"c) & "° " & FormatNumber(RecentDistance, 0) & " nm"
                             FullPositionString = FullPositionString & " at " & MessageGeneratedAt & " (" & RecentPositionString & ")"
-                            FullPositionString = FullPositionString & " (" & AircraftAltitude & " " & Latitude & " " & AircraftSpeed & " " & AircraftTrack & ")"
+                            FullPositionString = FullPositionString & " (" & LatitudeText & " " & LatitudeIndicator & " " & LongitudeText & " " & LongitudeIndicator & ")"
                         Else
                             ' Clearing the flag keeps unconvertible position text out of the
                             ' Position, Latitude and Longitude cells, and stops it being
                             ' forwarded.
                             PositionInformationFound = False
-                            FullPositionString = AircraftAltitude & " " & Latitude & " " & AircraftSpeed & " " & AircraftTrack & " at " & MessageGeneratedAt
+                            FullPositionString = LatitudeText & " " & LatitudeIndicator & " " & LongitudeText & " " & LongitudeIndicator & " at " & MessageGeneratedAt
                         End If
                     End If
-                    ETAInformationFound = ExtractETAInformation(FromDestination, MessageType, LastMessage, ETADate, ETATime)
-                    InterestingInformationFound = ExtractInterestingInformation(FromDestination, MessageType, LastMessage, InterestingInformation)
+                    ETAInformationFound = ExtractETAInformation(AcarsType, AirlineIATA, LastMessage, ETAAirport, ETATime)
+                    InterestingInformationFound = ExtractInterestingInformation(AcarsType, AirlineIATA, LastMessage, InterestingInformation)
 
                     ' This runs on the UI thread and DoEvents can re-enter other handlers. Waiting
                     ' until no deletion pass is flagged keeps row indexes from shifting during the
@@ -268,8 +268,8 @@ Partial Public Class MainForm
                                     If InStr(AircraftDataGrid.Rows(loopCounter).Cells("Position").Value, RecentPositionString) = 0 Then
                                         AircraftDataGrid.Rows(loopCounter).Cells("Position").Value = (FullPositionString & vbCrLf) & AircraftDataGrid.Rows(loopCounter).Cells("Position").Value
                                     End If
-                                    AircraftDataGrid.Rows(loopCounter).Cells("Latitude").Value = FormatNumber(Latitude2, 5)
-                                    AircraftDataGrid.Rows(loopCounter).Cells("Longitude").Value = FormatNumber(Longitude2, 5)
+                                    AircraftDataGrid.Rows(loopCounter).Cells("Latitude").Value = FormatNumber(Latitude, 5)
+                                    AircraftDataGrid.Rows(loopCounter).Cells("Longitude").Value = FormatNumber(Longitude, 5)
                                     ' "DISPLAYALL" forwards every position. "DISPLAYNONADSB"
                                     ' forwards only rows whose ADSB cell is false. Any other
                                     ' setting forwards nothing.
@@ -312,7 +312,7 @@ Partial Public Class MainForm
                                             ' callsign, speed, track, vertical rate and squawk are
                                             ' left empty, altitude is sent as 0, and the four flag
                                             ' fields are 0.
-                                            SyntheticMsg = SyntheticMsg & ",,0,,," & FormatNumber(Latitude2, 5) & "," & FormatNumber(Longitude2, 5) & ",,,0,0,0,0" & vbCrLf
+                                            SyntheticMsg = SyntheticMsg & ",,0,,," & FormatNumber(Latitude, 5) & "," & FormatNumber(Longitude, 5) & ",,,0,0,0,0" & vbCrLf
 
                                             SendMessageToPort(SyntheticMsg)
 
@@ -321,7 +321,7 @@ Partial Public Class MainForm
                                     End If
                                 End If
                                 If ETAInformationFound Then
-                                    AircraftDataGrid.Rows(loopCounter).Cells("ETA").Value = ETADate & " @ " & ETATime
+                                    AircraftDataGrid.Rows(loopCounter).Cells("ETA").Value = ETAAirport & " @ " & ETATime
                                 End If
                                 If InterestingInformationFound Then
                                     ' Newest remarks go first, separated from older ones by a

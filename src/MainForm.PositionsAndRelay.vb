@@ -353,7 +353,6 @@ Partial Public Class MainForm
     Private Sub DisplayRequiredAircraft(ByVal InType As String)
 
         Dim DGIndex As Integer
-        Dim DGInnerIndex As Integer
 
         If AircraftDataGrid.RowCount > 0 Then
             ' InType must be one of the DISPLAYALL or DISPLAYNONADSB strings. Any other value
@@ -364,13 +363,13 @@ Partial Public Class MainForm
                         AircraftDataGrid.Rows(DGIndex).Visible = True
                     Next
                 Case "DISPLAYNONADSB"
-                    For DGInnerIndex = 0 To AircraftDataGrid.RowCount - 1
+                    For DGIndex = 0 To AircraftDataGrid.RowCount - 1
                         ' CBool of an empty cell is False, so rows without an ADSB value stay
                         ' visible.
-                        If CBool(AircraftDataGrid.Rows(DGInnerIndex).Cells("ADSB").Value) = True Then
-                            AircraftDataGrid.Rows(DGInnerIndex).Visible = False
+                        If CBool(AircraftDataGrid.Rows(DGIndex).Cells("ADSB").Value) = True Then
+                            AircraftDataGrid.Rows(DGIndex).Visible = False
                         Else
-                            AircraftDataGrid.Rows(DGInnerIndex).Visible = True
+                            AircraftDataGrid.Rows(DGIndex).Visible = True
                         End If
                     Next
                 Case Else 

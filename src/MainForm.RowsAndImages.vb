@@ -18,8 +18,8 @@ Partial Public Class MainForm
         Dim CountryName As String = ""
         Dim CountryBmp As String = ""
         Dim CountryBinary As String = ""
-        Dim ModeSHex As String = ""
-        Dim CountryFlagIndex As Int16
+        Dim ModeSBinary As String = ""
+        Dim FlagIndex As Int16
 
         ' ADS-B stays False unless the database returns an id above zero.
         ADSB = False
@@ -28,7 +28,7 @@ Partial Public Class MainForm
             SerialNo = ""
             RegisteredOwners = ""
             AircraftOperator = ""
-            CountryFlagIndex = 0
+            FlagIndex = 0
             GetAircraftInfo(InputRegistration, InputBasestationDatabaseFilename, AircraftId, ModeS, ICAO, AircraftType, SerialNo, RegisteredOwners, AircraftOperator)
 
             'Check if aircraft supports ADSB
@@ -95,29 +95,27 @@ Partial Public Class MainForm
                     ' already written above.
                     Try
                         'Add flag images and country information to table (use ModeS to calculate from Countries database)
-                        ModeSHex = ConvertHexToBinary(ModeS)
-                        GetCountryFlagName(ModeSHex, CountryName, CountryBmp)
-                        CountryFlagIndex = FindFlag("COUNTRY", CountryBmp)
+                        ModeSBinary = ConvertHexToBinary(ModeS)
+                        GetCountryFlagName(ModeSBinary, CountryName, CountryBmp)
+                        FlagIndex = FindFlag("COUNTRY", CountryBmp)
                         ' FindFlag returns -1 when no image has that name. The cell style is then
                         ' cleared instead of an image being set.
-                        If CountryFlagIndex = -1 Then
+                        If FlagIndex = -1 Then
                             AircraftDataGrid.Rows(i).Cells("Flag").Style = Nothing
                         Else
-                            AircraftDataGrid.Rows(i).Cells("Flag").Value = CountryFlagsArray(CountryFlagIndex).Image
+                            AircraftDataGrid.Rows(i).Cells("Flag").Value = CountryFlagsArray(FlagIndex).Image
                         End If
-                        ' CountryFlagIndex is reused here for the operator index and below for the
-                        ' silhouette index.
-                        CountryFlagIndex = FindFlag("OPERATOR", AircraftOperator)
-                        If CountryFlagIndex = -1 Then
+                        FlagIndex = FindFlag("OPERATOR", AircraftOperator)
+                        If FlagIndex = -1 Then
                             AircraftDataGrid.Rows(i).Cells("Operator Logo").Style = Nothing
                         Else
-                            AircraftDataGrid.Rows(i).Cells("Operator Logo").Value = OperatorFlagsArray(CountryFlagIndex).Image
+                            AircraftDataGrid.Rows(i).Cells("Operator Logo").Value = OperatorFlagsArray(FlagIndex).Image
                         End If
-                        CountryFlagIndex = FindFlag("SILHOUETTE", ICAO)
-                        If CountryFlagIndex = -1 Then
+                        FlagIndex = FindFlag("SILHOUETTE", ICAO)
+                        If FlagIndex = -1 Then
                             AircraftDataGrid.Rows(i).Cells("Silhouette").Style = Nothing
                         Else
-                            AircraftDataGrid.Rows(i).Cells("Silhouette").Value = SilhouettesArray(CountryFlagIndex).Image
+                            AircraftDataGrid.Rows(i).Cells("Silhouette").Value = SilhouettesArray(FlagIndex).Image
                         End If
                         AircraftDataGrid.Rows(i).Cells("DateTime").Value = Now
                         RowCountLabel.Text = NumberOfVisibleRows & "/" & AircraftDataGrid.RowCount & " rows"

@@ -383,19 +383,19 @@ Partial Public Class MainForm
 
         '   Function to extract position information from message before displaying on listview.
 
-        Dim RouteCounter As Integer
+        Dim PositionCounter As Integer
         Dim MatchFound As Boolean = False
         Try
 
             '   Search for template based on ACARS type, Airline and unique text
-            For RouteCounter = LBound(PositionsArray) To UBound(PositionsArray)
-                If (PositionsArray(RouteCounter).AcarsType = EPIAcarsType Or PositionsArray(RouteCounter).AcarsType = "ALL") And (PositionsArray(RouteCounter).AirlineIATA = EPIAcarsAirlineIATA Or PositionsArray(RouteCounter).AirlineIATA = "ALL") Then
+            For PositionCounter = LBound(PositionsArray) To UBound(PositionsArray)
+                If (PositionsArray(PositionCounter).AcarsType = EPIAcarsType Or PositionsArray(PositionCounter).AcarsType = "ALL") And (PositionsArray(PositionCounter).AirlineIATA = EPIAcarsAirlineIATA Or PositionsArray(PositionCounter).AirlineIATA = "ALL") Then
 
                     '   If no unique text search required reset match found
-                    If PositionsArray(RouteCounter).StartOfUniqueText = 0 Then
+                    If PositionsArray(PositionCounter).StartOfUniqueText = 0 Then
                         MatchFound = True
                     Else
-                        If Mid$(EPIAcarsMessage, (PositionsArray(RouteCounter).StartOfUniqueText), Len(PositionsArray(RouteCounter).UniqueText)) = PositionsArray(RouteCounter).UniqueText Then
+                        If Mid$(EPIAcarsMessage, (PositionsArray(PositionCounter).StartOfUniqueText), Len(PositionsArray(PositionCounter).UniqueText)) = PositionsArray(PositionCounter).UniqueText Then
                             '   Match found
                             MatchFound = True
                         End If
@@ -405,29 +405,29 @@ Partial Public Class MainForm
                     If MatchFound Then
                         ' The indicator is a single character at the stored position. It comes
                         ' back empty only when that position is past the end of the message.
-                        EPILatitudeIndicator = Mid$(EPIAcarsMessage, PositionsArray(RouteCounter).NorthSouthIndicator, 1)
+                        EPILatitudeIndicator = Mid$(EPIAcarsMessage, PositionsArray(PositionCounter).NorthSouthIndicator, 1)
                         If Len(EPILatitudeIndicator) = 0 Then
                             ' EPILatitudeIndicator has already been set to an empty string when
                             ' this returns False.
                             Return False
                         End If
-                        EPILatitude = Mid$(EPIAcarsMessage, PositionsArray(RouteCounter).StartOfLatitude, PositionsArray(RouteCounter).EndOfLatitude - PositionsArray(RouteCounter).StartOfLatitude + 1)
+                        EPILatitude = Mid$(EPIAcarsMessage, PositionsArray(PositionCounter).StartOfLatitude, PositionsArray(PositionCounter).EndOfLatitude - PositionsArray(PositionCounter).StartOfLatitude + 1)
                         ' Turns space padding into leading zeros, for example " 5123" becomes
                         ' "05123", so the value stays a digit string.
                         EPILatitude = Replace(EPILatitude, " ", "0")
-                        EPILongitudeIndicator = Mid$(EPIAcarsMessage, PositionsArray(RouteCounter).EastWestIndicator, 1)
+                        EPILongitudeIndicator = Mid$(EPIAcarsMessage, PositionsArray(PositionCounter).EastWestIndicator, 1)
                         If Len(EPILongitudeIndicator) = 0 Then
                             ' The latitude outputs have already been overwritten when this returns
                             ' False.
                             Return False
                         End If
-                        EPILongitude = Mid$(EPIAcarsMessage, PositionsArray(RouteCounter).StartOfLongitude, PositionsArray(RouteCounter).EndOfLongitude - PositionsArray(RouteCounter).StartOfLongitude + 1)
+                        EPILongitude = Mid$(EPIAcarsMessage, PositionsArray(PositionCounter).StartOfLongitude, PositionsArray(PositionCounter).EndOfLongitude - PositionsArray(PositionCounter).StartOfLongitude + 1)
                         EPILongitude = Replace(EPILongitude, " ", "0")
                         Return True
                     End If
 
                 End If
-            Next RouteCounter
+            Next PositionCounter
         Catch ex As Exception
             ErrorParameter(1).ParamName = "EPIAcarsType"
             ErrorParameter(1).ParamValue = EPIAcarsType

@@ -34,8 +34,8 @@ Module MainModule
 
     Public RemoteClientList() As Net.Sockets.TcpClient
 
-    Public Sub Sleep(ByVal dwMilliseconds As Long)
-        System.Threading.Thread.Sleep(CInt(dwMilliseconds))
+    Public Sub Sleep(ByVal Milliseconds As Long)
+        System.Threading.Thread.Sleep(CInt(Milliseconds))
     End Sub
 
     Public LocalClientSocket As Net.Sockets.TcpClient = Nothing
