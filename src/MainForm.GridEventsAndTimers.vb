@@ -125,7 +125,6 @@ Partial Public Class MainForm
         Dim CH2BCounter As Int16 = 0
         Dim CH2BCharacter As String = ""
         Dim CH2BOutputBinary As String = ""
-        Dim CH2BBinary As String = ""
 
         ' Only the first six characters are read, giving the 24 bits of a Mode S address. For
         ' example, "4CA123" becomes "010011001010000100100011".

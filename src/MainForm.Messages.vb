@@ -9,9 +9,6 @@ Imports System.Threading
 Partial Public Class MainForm
     Inherits System.Windows.Forms.Form
 
-#Region "Variable Declarations"
-#End Region
-
     Private Sub ProcessRealtimeData()
 
         ' The buffer is slightly larger than the most that one Read call requests, which is 8 *
@@ -165,7 +162,6 @@ Partial Public Class MainForm
         Dim InterestingInformationFound As Boolean = False
         Dim FullPositionString As String = ""
         Dim ValidRegistration As Boolean = False
-        Dim PositionReportAvailable As String = ""
         Dim Latitude As Double = 0.0
         Dim Longitude As Double = 0.0
         Dim RecentDistance As Double = 0.0

@@ -17,7 +17,6 @@ Partial Public Class MainForm
         Dim ADSB As Boolean
         Dim CountryName As String = ""
         Dim CountryBmp As String = ""
-        Dim CountryBinary As String = ""
         Dim ModeSBinary As String = ""
         Dim FlagIndex As Int16
 

@@ -368,7 +368,6 @@ Partial Public Class MainForm
         End If
     End Sub
     Private Sub StartButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StartButton.Click
-        Const PROCEDURE_NAME As String = "StartButton_Click"
         Dim BackgroundWorkerInputs As BackgroundWorkerServerClass
         OptionsButton.Enabled = False                                           ' Disable the 'Options' option button
         VROptionsButton.Enabled = False

@@ -6,8 +6,6 @@ Imports System.Data.Sqlite
 Partial Public Class MainForm
     Inherits Form
 
-    '   Arrays to hold templates
-
     ''' <summary>
     ''' Reads the template file into the four arrays. Each line is comma separated: field 0 is
     ''' ROUTE, POSITION, ETA or INTERESTING, field 1 the ACARS type, field 2 the airline, field 3 an
