@@ -27,7 +27,6 @@ Public Class BackgroundWorkerServerClass
         worker.ReportProgress(20)
 
         'Loop forever listening for additional connections
-AcceptNewRemoteAircraft:
         Dim tempRemoteClientSocket As TcpClient = Nothing
 
         Do

@@ -169,7 +169,7 @@ Partial Public Class MainForm
         Dim RecentPositionString As String = ""
         Dim StringArray() As String
         Dim loopCounter As Integer
-        Dim fts As DateTime
+        Dim TimeStamp As DateTime
         Dim SyntheticMsg As String
         Try
 
@@ -275,7 +275,7 @@ Partial Public Class MainForm
                                             ' lines is swallowed, so the grid update for this
                                             ' message still completes.
                                             SyntheticMsg = ""
-                                            fts = Now()
+                                            TimeStamp = Now()
                                             ' A Misc value of "POSITION" records that the AIR, ID
                                             ' and MSG,1 lines were already sent for this row. They
                                             ' go out once, ahead of the first MSG,3 position line.
@@ -284,17 +284,17 @@ Partial Public Class MainForm
                                                 SyntheticMsg += AircraftDataGrid.Rows(loopCounter).Cells("DummyFlightId").Value & ","
                                                 ' The same timestamp fills both the generated and
                                                 ' the logged date/time fields.
-                                                SyntheticMsg = SyntheticMsg & fts.ToString("yyyy/MM/dd") & "," & fts.ToString("HH:mm:ss.fff") & ","
-                                                SyntheticMsg = SyntheticMsg & fts.ToString("yyyy/MM/dd") & "," & fts.ToString("HH:mm:ss.fff") & vbCrLf
+                                                SyntheticMsg = SyntheticMsg & TimeStamp.ToString("yyyy/MM/dd") & "," & TimeStamp.ToString("HH:mm:ss.fff") & ","
+                                                SyntheticMsg = SyntheticMsg & TimeStamp.ToString("yyyy/MM/dd") & "," & TimeStamp.ToString("HH:mm:ss.fff") & vbCrLf
                                                 SyntheticMsg += "ID,,1," & AircraftDataGrid.Rows(loopCounter).Cells("AircraftId").Value & "," & AircraftDataGrid.Rows(loopCounter).Cells("ModeS").Value & ","
                                                 SyntheticMsg += AircraftDataGrid.Rows(loopCounter).Cells("DummyFlightId").Value & ","
-                                                SyntheticMsg = SyntheticMsg & fts.ToString("yyyy/MM/dd") & "," & fts.ToString("HH:mm:ss.fff") & ","
-                                                SyntheticMsg = SyntheticMsg & fts.ToString("yyyy/MM/dd") & "," & fts.ToString("HH:mm:ss.fff") & ","
+                                                SyntheticMsg = SyntheticMsg & TimeStamp.ToString("yyyy/MM/dd") & "," & TimeStamp.ToString("HH:mm:ss.fff") & ","
+                                                SyntheticMsg = SyntheticMsg & TimeStamp.ToString("yyyy/MM/dd") & "," & TimeStamp.ToString("HH:mm:ss.fff") & ","
                                                 SyntheticMsg += AircraftDataGrid.Rows(loopCounter).Cells("FlightId").Value & vbCrLf
                                                 SyntheticMsg += "MSG,1,1," & AircraftDataGrid.Rows(loopCounter).Cells("AircraftId").Value & "," & AircraftDataGrid.Rows(loopCounter).Cells("ModeS").Value & ","
                                                 SyntheticMsg += AircraftDataGrid.Rows(loopCounter).Cells("DummyFlightId").Value & ","
-                                                SyntheticMsg = SyntheticMsg & fts.ToString("yyyy/MM/dd") & "," & fts.ToString("HH:mm:ss.fff") & ","
-                                                SyntheticMsg = SyntheticMsg & fts.ToString("yyyy/MM/dd") & "," & fts.ToString("HH:mm:ss.fff") & ","
+                                                SyntheticMsg = SyntheticMsg & TimeStamp.ToString("yyyy/MM/dd") & "," & TimeStamp.ToString("HH:mm:ss.fff") & ","
+                                                SyntheticMsg = SyntheticMsg & TimeStamp.ToString("yyyy/MM/dd") & "," & TimeStamp.ToString("HH:mm:ss.fff") & ","
                                                 SyntheticMsg += AircraftDataGrid.Rows(loopCounter).Cells("FlightId").Value & ",,,,,,,,,,," & vbCrLf
                                                 AircraftDataGrid.Rows(loopCounter).Cells("Misc").Value = "POSITION"
                                             End If
@@ -302,8 +302,8 @@ Partial Public Class MainForm
                                             SyntheticMsg += "MSG,3,1," & AircraftDataGrid.Rows(loopCounter).Cells("AircraftId").Value & ","
                                             SyntheticMsg += AircraftDataGrid.Rows(loopCounter).Cells("ModeS").Value & ","
                                             SyntheticMsg += AircraftDataGrid.Rows(loopCounter).Cells("DummyFlightId").Value & ","
-                                            SyntheticMsg = SyntheticMsg & fts.ToString("yyyy/MM/dd") & "," & fts.ToString("HH:mm:ss.fff") & ","
-                                            SyntheticMsg = SyntheticMsg & fts.ToString("yyyy/MM/dd") & "," & fts.ToString("HH:mm:ss.fff")
+                                            SyntheticMsg = SyntheticMsg & TimeStamp.ToString("yyyy/MM/dd") & "," & TimeStamp.ToString("HH:mm:ss.fff") & ","
+                                            SyntheticMsg = SyntheticMsg & TimeStamp.ToString("yyyy/MM/dd") & "," & TimeStamp.ToString("HH:mm:ss.fff")
                                             ' This is a BaseStation-style MSG,3 line. The
                                             ' callsign, speed, track, vertical rate and squawk are
                                             ' left empty, altitude is sent as 0, and the four flag
