@@ -14,8 +14,8 @@ Partial Public Class MainForm
         Dim j As Integer
 
         TempColumnString = ""                                                   ' Initialise the column widths saved settings string
-        ' The count of 19 columns here must match the UBound check of 18 in LoadDataGridSettings,
-        ' otherwise every saved layout is discarded on the next start.
+        ' LoadDataGridSettings checks for the same NUMBEROFUSERCOLUMNS entries, otherwise every
+        ' saved layout is discarded on the next start.
         My.Settings.NumberOfUserColumns = NUMBEROFUSERCOLUMNS
         For i = 0 To NUMBEROFUSERCOLUMNS - 1                                    ' Loop round each of the datagrid columns
             TempColumnString = TempColumnString & AircraftDataGrid.Columns(i).Width & ","
